@@ -1,0 +1,189 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()>
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()>
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
+        Me.btnClickThis = New System.Windows.Forms.Button()
+        Me.lblHelloWorld = New System.Windows.Forms.Label()
+        Me.txtFinalUrl = New System.Windows.Forms.TextBox()
+        Me.txtRMA = New System.Windows.Forms.TextBox()
+        Me.Label1 = New System.Windows.Forms.Label()
+        Me.btnEditBaseUrl = New System.Windows.Forms.Button()
+        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnFedexShipping = New System.Windows.Forms.Button()
+        Me.btnDHLShipping = New System.Windows.Forms.Button()
+        Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
+        Me.AboutToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.lblCoppiedNotifyer = New System.Windows.Forms.Label()
+        Me.Timer1 = New System.Windows.Forms.Timer(Me.components)
+        Me.MenuStrip1.SuspendLayout()
+        Me.SuspendLayout()
+        '
+        'btnClickThis
+        '
+        Me.btnClickThis.Location = New System.Drawing.Point(11, 203)
+        Me.btnClickThis.Name = "btnClickThis"
+        Me.btnClickThis.Size = New System.Drawing.Size(138, 23)
+        Me.btnClickThis.TabIndex = 0
+        Me.btnClickThis.Text = "Copy to Clipboard"
+        Me.btnClickThis.UseVisualStyleBackColor = True
+        '
+        'lblHelloWorld
+        '
+        Me.lblHelloWorld.AutoSize = True
+        Me.lblHelloWorld.Location = New System.Drawing.Point(8, 161)
+        Me.lblHelloWorld.Name = "lblHelloWorld"
+        Me.lblHelloWorld.Size = New System.Drawing.Size(99, 13)
+        Me.lblHelloWorld.TabIndex = 1
+        Me.lblHelloWorld.Text = "Final Tracking URL"
+        '
+        'txtFinalUrl
+        '
+        Me.txtFinalUrl.Location = New System.Drawing.Point(12, 177)
+        Me.txtFinalUrl.Name = "txtFinalUrl"
+        Me.txtFinalUrl.ReadOnly = True
+        Me.txtFinalUrl.Size = New System.Drawing.Size(652, 20)
+        Me.txtFinalUrl.TabIndex = 2
+        '
+        'txtRMA
+        '
+        Me.txtRMA.Location = New System.Drawing.Point(12, 41)
+        Me.txtRMA.Name = "txtRMA"
+        Me.txtRMA.Size = New System.Drawing.Size(197, 20)
+        Me.txtRMA.TabIndex = 3
+        '
+        'Label1
+        '
+        Me.Label1.AutoSize = True
+        Me.Label1.Location = New System.Drawing.Point(9, 24)
+        Me.Label1.Name = "Label1"
+        Me.Label1.Size = New System.Drawing.Size(200, 13)
+        Me.Label1.TabIndex = 4
+        Me.Label1.Text = "Customer Reference or Shipping Number"
+        '
+        'btnEditBaseUrl
+        '
+        Me.btnEditBaseUrl.Location = New System.Drawing.Point(12, 70)
+        Me.btnEditBaseUrl.Name = "btnEditBaseUrl"
+        Me.btnEditBaseUrl.Size = New System.Drawing.Size(137, 23)
+        Me.btnEditBaseUrl.TabIndex = 9
+        Me.btnEditBaseUrl.Text = "TNT Customer Referance"
+        Me.btnEditBaseUrl.UseVisualStyleBackColor = True
+        '
+        'Button1
+        '
+        Me.Button1.Location = New System.Drawing.Point(155, 70)
+        Me.Button1.Name = "Button1"
+        Me.Button1.Size = New System.Drawing.Size(137, 23)
+        Me.Button1.TabIndex = 10
+        Me.Button1.Text = "TNT Shipping Number"
+        Me.Button1.UseVisualStyleBackColor = True
+        '
+        'btnFedexShipping
+        '
+        Me.btnFedexShipping.Location = New System.Drawing.Point(298, 70)
+        Me.btnFedexShipping.Name = "btnFedexShipping"
+        Me.btnFedexShipping.Size = New System.Drawing.Size(137, 23)
+        Me.btnFedexShipping.TabIndex = 11
+        Me.btnFedexShipping.Text = "FedEx Shipping Number"
+        Me.btnFedexShipping.UseVisualStyleBackColor = True
+        '
+        'btnDHLShipping
+        '
+        Me.btnDHLShipping.Location = New System.Drawing.Point(441, 69)
+        Me.btnDHLShipping.Name = "btnDHLShipping"
+        Me.btnDHLShipping.Size = New System.Drawing.Size(137, 23)
+        Me.btnDHLShipping.TabIndex = 12
+        Me.btnDHLShipping.Text = "DHL Shipping Number"
+        Me.btnDHLShipping.UseVisualStyleBackColor = True
+        '
+        'MenuStrip1
+        '
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AboutToolStripMenuItem})
+        Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
+        Me.MenuStrip1.Name = "MenuStrip1"
+        Me.MenuStrip1.Size = New System.Drawing.Size(587, 24)
+        Me.MenuStrip1.TabIndex = 13
+        Me.MenuStrip1.Text = "MenuStrip1"
+        '
+        'AboutToolStripMenuItem
+        '
+        Me.AboutToolStripMenuItem.Name = "AboutToolStripMenuItem"
+        Me.AboutToolStripMenuItem.Size = New System.Drawing.Size(52, 20)
+        Me.AboutToolStripMenuItem.Text = "About"
+        '
+        'lblCoppiedNotifyer
+        '
+        Me.lblCoppiedNotifyer.AutoSize = True
+        Me.lblCoppiedNotifyer.Location = New System.Drawing.Point(13, 100)
+        Me.lblCoppiedNotifyer.Name = "lblCoppiedNotifyer"
+        Me.lblCoppiedNotifyer.Size = New System.Drawing.Size(92, 13)
+        Me.lblCoppiedNotifyer.TabIndex = 14
+        Me.lblCoppiedNotifyer.Text = "lblCoppiedNotifyer"
+        '
+        'Timer1
+        '
+        '
+        'Form1
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(587, 122)
+        Me.Controls.Add(Me.lblCoppiedNotifyer)
+        Me.Controls.Add(Me.btnDHLShipping)
+        Me.Controls.Add(Me.btnFedexShipping)
+        Me.Controls.Add(Me.Button1)
+        Me.Controls.Add(Me.btnEditBaseUrl)
+        Me.Controls.Add(Me.Label1)
+        Me.Controls.Add(Me.txtRMA)
+        Me.Controls.Add(Me.txtFinalUrl)
+        Me.Controls.Add(Me.lblHelloWorld)
+        Me.Controls.Add(Me.btnClickThis)
+        Me.Controls.Add(Me.MenuStrip1)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
+        Me.MaximizeBox = False
+        Me.Name = "Form1"
+        Me.Text = "Shipping Tracker"
+        Me.MenuStrip1.ResumeLayout(False)
+        Me.MenuStrip1.PerformLayout()
+        Me.ResumeLayout(False)
+        Me.PerformLayout()
+
+    End Sub
+
+    Friend WithEvents btnClickThis As Button
+    Friend WithEvents lblHelloWorld As Label
+    Friend WithEvents txtFinalUrl As TextBox
+    Friend WithEvents txtRMA As TextBox
+    Friend WithEvents Label1 As Label
+    Friend WithEvents btnEditBaseUrl As Button
+    Friend WithEvents Button1 As Button
+    Friend WithEvents btnFedexShipping As Button
+    Friend WithEvents btnDHLShipping As Button
+    Friend WithEvents MenuStrip1 As MenuStrip
+    Friend WithEvents AboutToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents lblCoppiedNotifyer As Label
+    Friend WithEvents Timer1 As Timer
+End Class
