@@ -5,10 +5,11 @@ Imports System.Web.Script.Serialization
 
 Public Module Updater
 
-    Private Const ApiLatest As String =
-        "https://updates.example/api/v1/repos/publisher/ShippingTracker/releases/latest"
-    Private Const ReleasesPage As String =
-        "https://updates.example/publisher/ShippingTracker/releases"
+    Private ReadOnly UpdateServer As String = ConfigurationManager.AppSettings("UpdateServer")
+    Private ReadOnly ApiLatest As String =
+        UpdateServer & "/api/v1/repos/publisher/ShippingTracker/releases/latest"
+    Private ReadOnly ReleasesPage As String =
+        UpdateServer & "/publisher/ShippingTracker/releases"
     Private Const AssetName As String = "Shipping Tracker.exe"
     Private Const ChecksumAssetName As String = "checksums.txt"
 
