@@ -35,9 +35,9 @@ Public Module UpdateServer
     Private Sub Answer(context As HttpListenerContext, releases As String, prefix As String)
         Dim path As String = Uri.UnescapeDataString(context.Request.Url.AbsolutePath)
         Dim body As Byte() = Nothing
-        Dim latest As String = LatestRelease(releases)
+        Dim latest As String = If(path = LatestPath, LatestRelease(releases), Nothing)
 
-        If path = LatestPath AndAlso latest IsNot Nothing Then
+        If latest IsNot Nothing Then
             Dim tag As String = IO.Path.GetFileName(latest)
             Dim assets As New List(Of Object)
             For Each file As String In Directory.GetFiles(latest)
