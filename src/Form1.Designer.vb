@@ -24,13 +24,13 @@ Partial Class Form1
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(Form1))
-        Me.btnClickThis = New System.Windows.Forms.Button()
-        Me.lblHelloWorld = New System.Windows.Forms.Label()
+        Me.btnCopyToClipboard = New System.Windows.Forms.Button()
+        Me.lblFinalUrl = New System.Windows.Forms.Label()
         Me.txtFinalUrl = New System.Windows.Forms.TextBox()
         Me.txtRMA = New System.Windows.Forms.TextBox()
         Me.Label1 = New System.Windows.Forms.Label()
-        Me.btnEditBaseUrl = New System.Windows.Forms.Button()
-        Me.Button1 = New System.Windows.Forms.Button()
+        Me.btnTNTReference = New System.Windows.Forms.Button()
+        Me.btnTNTShipping = New System.Windows.Forms.Button()
         Me.btnFedexShipping = New System.Windows.Forms.Button()
         Me.btnDHLShipping = New System.Windows.Forms.Button()
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
@@ -40,23 +40,23 @@ Partial Class Form1
         Me.MenuStrip1.SuspendLayout()
         Me.SuspendLayout()
         '
-        'btnClickThis
+        'btnCopyToClipboard
         '
-        Me.btnClickThis.Location = New System.Drawing.Point(11, 203)
-        Me.btnClickThis.Name = "btnClickThis"
-        Me.btnClickThis.Size = New System.Drawing.Size(138, 23)
-        Me.btnClickThis.TabIndex = 0
-        Me.btnClickThis.Text = "Copy to Clipboard"
-        Me.btnClickThis.UseVisualStyleBackColor = True
+        Me.btnCopyToClipboard.Location = New System.Drawing.Point(11, 203)
+        Me.btnCopyToClipboard.Name = "btnCopyToClipboard"
+        Me.btnCopyToClipboard.Size = New System.Drawing.Size(138, 23)
+        Me.btnCopyToClipboard.TabIndex = 0
+        Me.btnCopyToClipboard.Text = "Copy to Clipboard"
+        Me.btnCopyToClipboard.UseVisualStyleBackColor = True
         '
-        'lblHelloWorld
+        'lblFinalUrl
         '
-        Me.lblHelloWorld.AutoSize = True
-        Me.lblHelloWorld.Location = New System.Drawing.Point(8, 161)
-        Me.lblHelloWorld.Name = "lblHelloWorld"
-        Me.lblHelloWorld.Size = New System.Drawing.Size(99, 13)
-        Me.lblHelloWorld.TabIndex = 1
-        Me.lblHelloWorld.Text = "Final Tracking URL"
+        Me.lblFinalUrl.AutoSize = True
+        Me.lblFinalUrl.Location = New System.Drawing.Point(8, 161)
+        Me.lblFinalUrl.Name = "lblFinalUrl"
+        Me.lblFinalUrl.Size = New System.Drawing.Size(99, 13)
+        Me.lblFinalUrl.TabIndex = 1
+        Me.lblFinalUrl.Text = "Final Tracking URL"
         '
         'txtFinalUrl
         '
@@ -82,23 +82,23 @@ Partial Class Form1
         Me.Label1.TabIndex = 4
         Me.Label1.Text = "Customer Reference or Shipping Number"
         '
-        'btnEditBaseUrl
+        'btnTNTReference
         '
-        Me.btnEditBaseUrl.Location = New System.Drawing.Point(12, 70)
-        Me.btnEditBaseUrl.Name = "btnEditBaseUrl"
-        Me.btnEditBaseUrl.Size = New System.Drawing.Size(137, 23)
-        Me.btnEditBaseUrl.TabIndex = 9
-        Me.btnEditBaseUrl.Text = "TNT Customer Referance"
-        Me.btnEditBaseUrl.UseVisualStyleBackColor = True
+        Me.btnTNTReference.Location = New System.Drawing.Point(12, 70)
+        Me.btnTNTReference.Name = "btnTNTReference"
+        Me.btnTNTReference.Size = New System.Drawing.Size(137, 23)
+        Me.btnTNTReference.TabIndex = 9
+        Me.btnTNTReference.Text = "TNT Customer Referance"
+        Me.btnTNTReference.UseVisualStyleBackColor = True
         '
-        'Button1
+        'btnTNTShipping
         '
-        Me.Button1.Location = New System.Drawing.Point(155, 70)
-        Me.Button1.Name = "Button1"
-        Me.Button1.Size = New System.Drawing.Size(137, 23)
-        Me.Button1.TabIndex = 10
-        Me.Button1.Text = "TNT Shipping Number"
-        Me.Button1.UseVisualStyleBackColor = True
+        Me.btnTNTShipping.Location = New System.Drawing.Point(155, 70)
+        Me.btnTNTShipping.Name = "btnTNTShipping"
+        Me.btnTNTShipping.Size = New System.Drawing.Size(137, 23)
+        Me.btnTNTShipping.TabIndex = 10
+        Me.btnTNTShipping.Text = "TNT Shipping Number"
+        Me.btnTNTShipping.UseVisualStyleBackColor = True
         '
         'btnFedexShipping
         '
@@ -153,13 +153,13 @@ Partial Class Form1
         Me.Controls.Add(Me.lblCoppiedNotifyer)
         Me.Controls.Add(Me.btnDHLShipping)
         Me.Controls.Add(Me.btnFedexShipping)
-        Me.Controls.Add(Me.Button1)
-        Me.Controls.Add(Me.btnEditBaseUrl)
+        Me.Controls.Add(Me.btnTNTShipping)
+        Me.Controls.Add(Me.btnTNTReference)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.txtRMA)
         Me.Controls.Add(Me.txtFinalUrl)
-        Me.Controls.Add(Me.lblHelloWorld)
-        Me.Controls.Add(Me.btnClickThis)
+        Me.Controls.Add(Me.lblFinalUrl)
+        Me.Controls.Add(Me.btnCopyToClipboard)
         Me.Controls.Add(Me.MenuStrip1)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
@@ -173,13 +173,13 @@ Partial Class Form1
 
     End Sub
 
-    Friend WithEvents btnClickThis As Button
-    Friend WithEvents lblHelloWorld As Label
+    Friend WithEvents btnCopyToClipboard As Button
+    Friend WithEvents lblFinalUrl As Label
     Friend WithEvents txtFinalUrl As TextBox
     Friend WithEvents txtRMA As TextBox
     Friend WithEvents Label1 As Label
-    Friend WithEvents btnEditBaseUrl As Button
-    Friend WithEvents Button1 As Button
+    Friend WithEvents btnTNTReference As Button
+    Friend WithEvents btnTNTShipping As Button
     Friend WithEvents btnFedexShipping As Button
     Friend WithEvents btnDHLShipping As Button
     Friend WithEvents MenuStrip1 As MenuStrip

@@ -9,7 +9,7 @@ Public Class Form1
         ' than every interval.
         Timer1.Stop()
     End Sub
-    Private Sub btnEditBaseUrl_Click(sender As Object, e As EventArgs) Handles btnEditBaseUrl.Click
+    Private Sub btnTNTReference_Click(sender As Object, e As EventArgs) Handles btnTNTReference.Click
         'TNT Customer Referance button function.
         Dim CustomerRefNumber As String
 
@@ -36,7 +36,7 @@ Public Class Form1
     ''' <summary>
     ''' Differs from the reference button only in searchType=con instead of ref.
     ''' </summary>
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub btnTNTShipping_Click(sender As Object, e As EventArgs) Handles btnTNTShipping.Click
         'TNT Shipping Number button function
 
         Dim CustomerRefNumber As String
@@ -74,7 +74,7 @@ Public Class Form1
         Timer1.Start()
     End Sub
 
-    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles btnDHLShipping.Click
+    Private Sub btnDHLShipping_Click(sender As Object, e As EventArgs) Handles btnDHLShipping.Click
         'DHL Shipping Number button function
 
         Dim CustomerRefNumber As String

@@ -12,8 +12,8 @@ Public Class Form1Tests
     Public Sub EachButtonCopiesItsCarriersUrl()
         Using form As New Form1()
             form.Show()
-            Assert.Equal("https://www.tnt.com/express/en_au/site/shipping-tools/tracking.html?searchType=ref&cons=AB%2012%263", Click(form, form.btnEditBaseUrl))
-            Assert.Equal("https://www.tnt.com/express/en_au/site/shipping-tools/tracking.html?searchType=con&cons=AB%2012%263", Click(form, form.Button1))
+            Assert.Equal("https://www.tnt.com/express/en_au/site/shipping-tools/tracking.html?searchType=ref&cons=AB%2012%263", Click(form, form.btnTNTReference))
+            Assert.Equal("https://www.tnt.com/express/en_au/site/shipping-tools/tracking.html?searchType=con&cons=AB%2012%263", Click(form, form.btnTNTShipping))
             Assert.Equal("https://www.fedex.com/apps/fedextrack/?tracknumbers=AB%2012%263", Click(form, form.btnFedexShipping))
             Assert.Equal("https://www.dhl.com/au-en/home/tracking/tracking-express.html?submit=1&tracking-id=AB%2012%263", Click(form, form.btnDHLShipping))
         End Using
