@@ -105,7 +105,6 @@ Public Class Form1
 
         ' Clears the designer placeholder text so the label starts blank.
         lblCoppiedNotifyer.Text = ""
-        lblCoppiedNotifyer.Text = ""
 
         ' Runs to completion before the update check starts.
         Updater.CleanupOldBinary()
